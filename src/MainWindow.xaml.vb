@@ -297,6 +297,23 @@ Partial Public Class MainWindow
     End Sub
 
     ''' <summary>
+    ''' Removes every tablet device from WPF's stylus input, the documented workaround for touch
+    ''' screens that stall or lag the windows.
+    ''' </summary>
+    Public Sub DisableWPFTabletSupport()
+        Dim devices As TabletDeviceCollection = Tablet.TabletDevices
+        If devices.Count > 0 Then
+            Dim flags As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic
+            Dim stylusLogic As Object = GetType(InputManager).InvokeMember("StylusLogic", flags Or Reflection.BindingFlags.GetProperty, Nothing, InputManager.Current, Nothing)
+            If stylusLogic IsNot Nothing Then
+                While devices.Count > 0
+                    stylusLogic.GetType().InvokeMember("OnTabletRemoved", flags Or Reflection.BindingFlags.InvokeMethod, Nothing, stylusLogic, New Object() {CUInt(0)})
+                End While
+            End If
+        End If
+    End Sub
+
+    ''' <summary>
     ''' The named mutex is created already owned, and FirstApplicationInstance is True only if this
     ''' process created it. If the constructor throws, FirstApplicationInstance stays False and
     ''' start-up treats this run as a second instance. The field keeps the mutex alive until it is
@@ -349,7 +366,7 @@ Partial Public Class MainWindow
         DisplayWindow.SetProgressBarGraduation(CountDown.FractionAmberStart, CountDown.FractionRedStart)
     End Sub
 
-    Private Sub buttonPreset_Click(sender As Object, e As EventArgs)
+    Private Sub buttonPreset_Click(sender As Object, e As EventArgs) Handles buttonPreset1.Click, buttonPreset2.Click, buttonPreset3.Click, buttonPreset4.Click, buttonPreset5.Click, buttonPreset6.Click, buttonPreset7.Click, buttonPreset8.Click, buttonPreset9.Click
         Dim btn As ButtonPreset = CType(sender, ButtonPreset)
         ' Ctrl+click stores the picker's duration in the clicked preset, then all nine presets are
         ' written back to the settings.
@@ -384,7 +401,7 @@ Partial Public Class MainWindow
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
     ''' <remarks></remarks>
-    Private Sub DisplayMode_Click(sender As Object, e As ToggleButtonGroup.ToggleRoutedEventArgs)
+    Private Sub DisplayMode_Click(sender As Object, e As ToggleButtonGroup.ToggleRoutedEventArgs) Handles groupDisplay.Click
         'Set the display
         DisplayWindow.Mode = e.DisplayMode
         ' Clock mode clears TimerText; the next display tick refills it. ClockMode is saved so the

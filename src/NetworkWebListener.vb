@@ -229,6 +229,7 @@ window.onload = getTimer;
                 End Try
             End While
         End Using
+        tcpClient.Close()
     End Sub
 
 End Class

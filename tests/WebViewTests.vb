@@ -1,0 +1,36 @@
+Public Class WebViewTests
+
+    ''' <summary>
+    ''' One GET on 127.0.0.1; the whole response, status line and headers included.
+    ''' </summary>
+    Friend Shared Async Function HttpGet(port As Integer, path As String) As Task(Of String)
+        Using client As New TcpClient
+            Await client.ConnectAsync(IPAddress.Loopback, port)
+            Dim request As Byte() = Encoding.ASCII.GetBytes("GET " & path & " HTTP/1.1" & vbCrLf & "Host: 127.0.0.1" & vbCrLf & "Connection: closed" & vbCrLf & vbCrLf)
+            Dim stream As NetworkStream = client.GetStream()
+            Await stream.WriteAsync(request, 0, request.Length)
+            Using reader As New IO.StreamReader(stream, Encoding.ASCII)
+                Return Await reader.ReadToEndAsync()
+            End Using
+        End Using
+    End Function
+
+    <Fact>
+    Public Async Function ServesPageAndTimerAndRefusesOtherPaths() As Task
+        Dim web As New NetworkWebListener(18181, "")
+        Assert.True(web.TcpServerRunning)
+        web.TimeRemaining = "12:34"
+        web.Color = "FFA500"
+
+        Dim page As String = Await HttpGet(18181, "/")
+        Assert.StartsWith("HTTP/1.1 200 OK", page)
+        Assert.Contains("""/timer.txt""", page)
+
+        Dim timer As String = Await HttpGet(18181, "/timer.txt")
+        Assert.StartsWith("HTTP/1.1 200 OK", timer)
+        Assert.EndsWith("<span style=""color:#FFA500;"">12:34</span>", timer)
+
+        Assert.StartsWith("HTTP/1.1 400 Bad Request", Await HttpGet(18181, "/other.html"))
+    End Function
+
+End Class
