@@ -10,7 +10,9 @@ Public Class WebViewTests
             Dim stream As NetworkStream = client.GetStream()
             Await stream.WriteAsync(request, 0, request.Length)
             Using reader As New IO.StreamReader(stream, Encoding.ASCII)
-                Return Await reader.ReadToEndAsync()
+                Dim response As Task(Of String) = reader.ReadToEndAsync()
+                If Await Task.WhenAny(response, Task.Delay(10000)) IsNot response Then Throw New TimeoutException(path)
+                Return Await response
             End Using
         End Using
     End Function
