@@ -35,4 +35,28 @@ Public Class WebViewTests
         Assert.StartsWith("HTTP/1.1 400 Bad Request", Await HttpGet(18181, "/other.html"))
     End Function
 
+    <Fact>
+    Public Async Function KeepsTheConnectionForTheNextPoll() As Task
+        Dim web As New NetworkWebListener(18183, "")
+        web.TimeRemaining = "00:42"
+        Using client As New TcpClient
+            Await client.ConnectAsync(IPAddress.Loopback, 18183)
+            Dim stream As NetworkStream = client.GetStream()
+            For poll As Integer = 1 To 2
+                Dim request As Byte() = Encoding.ASCII.GetBytes("GET /timer.txt HTTP/1.1" & vbCrLf & "Host: 127.0.0.1" & vbCrLf & vbCrLf)
+                Await stream.WriteAsync(request, 0, request.Length)
+                Dim response As String = ""
+                Dim buffer(4095) As Byte
+                Do Until response.EndsWith("</span>")
+                    Dim read As Task(Of Integer) = stream.ReadAsync(buffer, 0, buffer.Length)
+                    Assert.Same(read, Await Task.WhenAny(read, Task.Delay(10000)))
+                    Assert.NotEqual(0, read.Result)
+                    response &= Encoding.ASCII.GetString(buffer, 0, read.Result)
+                Loop
+                Assert.StartsWith("HTTP/1.1 200 OK", response)
+                Assert.Contains(">00:42<", response)
+            Next
+        End Using
+    End Function
+
 End Class
