@@ -6,7 +6,6 @@ Namespace wyDay.TurboActivate
     <Flags>
     Public Enum TA_Flags As UInteger
         TA_SYSTEM = 1
-        TA_USER = 2
         TA_VERIFIED_TRIAL = 16
     End Enum
 
