@@ -333,7 +333,7 @@ Public Class DisplayWindow
 
     Private Sub DisplayWindow_Loaded(sender As Object, e As RoutedEventArgs) Handles Me.Loaded
         ' Applies the configured visibilities on first show.
-        Mode = modScreen.DisplayMode.TIMER
+        Mode = Mode
     End Sub
 
     Private Sub DisplayWindow_PreviewKeyUp(ByVal sender As Object, ByVal e As System.Windows.Input.KeyEventArgs) Handles Me.PreviewKeyUp

@@ -1025,7 +1025,7 @@ Partial Public Class MainWindow
         .LineHeight = DisplayWindow.messageBlock.LineHeight,
         .Text = tbMessage.Text & "X"  'To emulate the cursor "into the textbox line"
     }
-        Dim uiMsgTextBlockSize As New Size(DisplayWindow.messageBlock.ActualWidth, 100000.0)
+        Dim uiMsgTextBlockSize As New Size(DisplayWindow.MessageGrid.ActualWidth, 100000.0)
         tbTest.Measure(uiMsgTextBlockSize)
 
         If tbTest.DesiredSize.Height > (DisplayWindow.MessageGrid.ActualHeight - DisplayWindow.messageBlock.Margin.Top) Then

@@ -187,7 +187,7 @@ Public Class NetworkCommandListener
             ";state=" & state.ToString() &
             ";color=" & cd.Color.ToString() &
             ";mode=" & Window.DisplayWindow.Mode.ToString() &
-            ";end=" & If(state = CountDown.State.PLAYING, cd.EndTime.ToString("HH:mm:ss"), "") &
+            ";end=" & If(state = CountDown.State.PLAYING, cd.EndTime.ToString("HH\:mm\:ss"), "") &
             ";message=" & If(Window.SendingMessage, "1", "0")
     End Function
 
