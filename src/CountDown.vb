@@ -106,7 +106,7 @@ Public Class CountDown
             Else
                 ' TimeSpan.Hours wraps at 24, so days are folded back in. For example, 26 h gives
                 ' Days 1 and Hours 2, shown as "26".
-                If (Me.Config.Settings.ShowHours = False) And (ElapsedTime.Hours < 1) Then
+                If (Me.Config.Settings.ShowHours = False) And (ElapsedTime.TotalHours < 1) Then
                     'show min:sec only
                     Return ElapsedTime.ToString("mm\:ss")
                 Else
@@ -191,11 +191,12 @@ Public Class CountDown
 
     Public Sub Go(ByVal value As TimeSpan)
         _IsRunning = True
+        _IsPaused = False
         _duration = value
         _StartTime = Now
         _PauseSpan = New TimeSpan(0, 0, 0)
-        ' Go clears the pause total and the jog. Reset leaves them, but they are only read while
-        ' running.
+        ' Go ends any pause and clears the pause total and the jog. Reset leaves the total and the
+        ' jog, but they are only read while running.
         _JogTime = New TimeSpan(0, 0, 0)
         DoStateChanged()
     End Sub
@@ -231,21 +232,21 @@ Public Class CountDown
         Dim remaining As TimeSpan = TimeRemaining()
         Select Case Me.Config.Settings.TimeRemainingStringFormat
             Case FormatOption.LeadingZeroHoursMinutesSeconds
-                ' Custom TimeSpan formats print no minus sign and drop whole days, so a negative
-                ' remaining time looks positive here. The Else branch uses the standard format,
-                ' which keeps both.
-                Return String.Format("{0}", remaining.ToString("hh\:mm\:ss"))
+                ' Custom TimeSpan formats print no minus sign, so a negative remaining time looks
+                ' positive here; whole days are folded into the hours. The Else branch uses the
+                ' standard format, which keeps the sign.
+                Return String.Format("{0:00}{1}", Math.Abs(remaining.Days * 24 + remaining.Hours), remaining.ToString("\:mm\:ss"))
             Case FormatOption.HoursLeadingZeroMinutesSeconds
-                If remaining.Hours = 0 Then
+                If remaining.Days = 0 And remaining.Hours = 0 Then
                     Return String.Format("{0}", remaining.ToString("mm\:ss"))
                 Else
-                    Return String.Format("{0}", remaining.ToString("h\:mm\:ss"))
+                    Return String.Format("{0}{1}", Math.Abs(remaining.Days * 24 + remaining.Hours), remaining.ToString("\:mm\:ss"))
                 End If
             Case FormatOption.HoursMinutesLeadingZeroSeconds
-                If remaining.Hours = 0 Then
+                If remaining.Days = 0 And remaining.Hours = 0 Then
                     Return String.Format("{0}", remaining.ToString("m\:ss"))
                 Else
-                    Return String.Format("{0}", remaining.ToString("h\:mm\:ss"))
+                    Return String.Format("{0}{1}", Math.Abs(remaining.Days * 24 + remaining.Hours), remaining.ToString("\:mm\:ss"))
                 End If
             Case Else
                 Return String.Format("{0}", remaining.ToString())
@@ -415,12 +416,13 @@ Public Class CountDown
     Private Sub SecondTimerEventHandler(sender As Object, e As EventArgs)
         ' Floor makes the value step once per second, so 4.7 s gives 4. In overrun -0.3 s gives
         ' -1, so ticks keep coming. WholeSecondsLastValue starts at 0.
-        If Math.Floor(TimeRemaining.TotalSeconds) <> WholeSecondsLastValue Then
+        Dim WholeSeconds As Double = Math.Floor(TimeRemaining.TotalSeconds)
+        If WholeSeconds <> WholeSecondsLastValue Then
             Dim cde As New CountDownSecondTickArgs
             cde.TimeRemainingString = TimeRemaining.ToString("hh\:mm\:ss")
             RaiseEvent SecondsTick(Me, cde)
         End If
-        WholeSecondsLastValue = Math.Floor(TimeRemaining.TotalSeconds)
+        WholeSecondsLastValue = WholeSeconds
     End Sub
 
     Private Sub SecondTimerEventManual()
@@ -433,7 +435,7 @@ Public Class CountDown
         Dim ret As String = ""
         ' Every part is made absolute, so a negative time comes out unsigned and callers must show
         ' overrun some other way.
-        If remaining < New TimeSpan(1, 0, 0) And showHours = False Then
+        If remaining.Duration() < New TimeSpan(1, 0, 0) And showHours = False Then
             ret = Math.Abs(remaining.Minutes).ToString("D2") & ":" & Math.Abs(remaining.Seconds).ToString("D2")
         Else
             ret = Math.Abs(remaining.Days * 24 + remaining.Hours).ToString("D2") &

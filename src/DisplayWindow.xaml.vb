@@ -170,7 +170,7 @@ Public Class DisplayWindow
         End Get
         Set(value As Double)
             _MyOpacity = value
-            grid.Opacity = Config.Settings.DisplayWindowBrightness
+            grid.Opacity = value
         End Set
     End Property
 
@@ -214,7 +214,7 @@ Public Class DisplayWindow
 
     Public Property Visibility_ProgressBar As Boolean
         Get
-            Return topBarCanvas.Visibility
+            Return topBarCanvas.Visibility = Visibility.Visible
         End Get
         Set(ByVal value As Boolean)
 
@@ -232,7 +232,7 @@ Public Class DisplayWindow
 
     Public Property Visibility_ClockWithTimer As Boolean
         Get
-            Return Me.textClock.Visibility
+            Return Me.textClock.Visibility = Visibility.Visible
         End Get
         Set(ByVal value As Boolean)
 
@@ -251,7 +251,7 @@ Public Class DisplayWindow
 
     Public Property Visibility_Timer As Boolean
         Get
-            Return Me.textTimer.Visibility
+            Return Me.textTimer.Visibility = Visibility.Visible
         End Get
         Set(ByVal value As Boolean)
 
@@ -269,7 +269,7 @@ Public Class DisplayWindow
 
     Public Property Visibillty_TestPattern As Boolean
         Get
-            Return Me.test.Visibility
+            Return Me.test.Visibility = Visibility.Visible
         End Get
         Set(ByVal value As Boolean)
 

@@ -73,6 +73,7 @@ Partial Public Class MainWindow
         If Not IsApplicationFirstInstance() Then
             MessageBox.Show("Application already running", "Countdown Timer 2.0")
             Application.Current.Shutdown()
+            Exit Sub
         End If
 
         ' Build the settings dialog
@@ -228,6 +229,8 @@ Partial Public Class MainWindow
     ''' The picker's duration is stored before Save, so the next start restores it.
     ''' </summary>
     Private Sub MainWindow_Closing(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
+        ' A second instance stopped before loading settings, so it leaves the shared file alone.
+        If Not FirstApplicationInstance Then Exit Sub
         ' Add last timespanpicker value to settings
         Config.Settings.Duration = timeSpanPicker.Duration
 
@@ -712,6 +715,7 @@ Partial Public Class MainWindow
         Dim result = MessageBox.Show("Are you sure you want to delete current settings and load defaults?", "Countdown Timer 2.0", MessageBoxButton.YesNo, MessageBoxImage.Question)
         If (result = MessageBoxResult.Yes) Then
             Config.LoadDefaults()
+            OnLoad = True
             ApplySettings()
             ApplyDisplayWindowSettings()
         End If
@@ -810,7 +814,7 @@ Partial Public Class MainWindow
         Width = Config.Settings.MainWindowWidth
         Height = Config.Settings.MainWindowHeight
 
-        'Line below to set network textbox only once
+        ' At start and after Load Defaults: presets, picker, sound toggle, network text and mode
         If OnLoad Then
 
             buttonPreset1.Time = Config.Settings.Preset1

@@ -201,7 +201,7 @@ window.onload = getTimer;
 
                     If read > 0 Then
                         Dim data As String = System.Text.Encoding.ASCII.GetString(buffer, 0, read)
-                        If data.Contains("Connection: closed") Then keepalive = False
+                        If data.Contains("Connection: close") Then keepalive = False
                         Dim FileContents As String = ParsePacket(data)
                         ' Under ASCII the byte count equals the character count, so
                         ' Content-length matches the body. Non-ASCII characters are replaced.
@@ -211,8 +211,8 @@ window.onload = getTimer;
                             header = header400
                             keepalive = False
                         End If
-                        'Html Header
-                        header += "Content-length: " & bytes.Length.ToString + vbCrLf + vbCrLf
+                        ' header400 already holds its body, so only a 200 gets the length.
+                        If FileContents <> "" Then header += "Content-length: " & bytes.Length.ToString + vbCrLf + vbCrLf
                         'added Html to header
                         header += FileContents
                         'send data to client

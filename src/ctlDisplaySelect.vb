@@ -64,9 +64,9 @@ Public Class ctlDisplaySelect
         Protected Overrides Sub OnPaint(pevent As System.Windows.Forms.PaintEventArgs)
             MyBase.OnPaint(pevent)
             If Primary Then
-                Dim myFont As New Font("Microsoft Sans Serif", 8)
-                Dim myBrush As New SolidBrush(Color.Black)
-                pevent.Graphics.DrawString("Primary", myFont, myBrush, New Point(3, 3))
+                Using myFont As New Font("Microsoft Sans Serif", 8), myBrush As New SolidBrush(Color.Black)
+                    pevent.Graphics.DrawString("Primary", myFont, myBrush, New Point(3, 3))
+                End Using
             End If
         End Sub
     End Class

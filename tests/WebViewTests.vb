@@ -6,7 +6,7 @@ Public Class WebViewTests
     Friend Shared Async Function HttpGet(port As Integer, path As String) As Task(Of String)
         Using client As New TcpClient
             Await client.ConnectAsync(IPAddress.Loopback, port)
-            Dim request As Byte() = Encoding.ASCII.GetBytes("GET " & path & " HTTP/1.1" & vbCrLf & "Host: 127.0.0.1" & vbCrLf & "Connection: closed" & vbCrLf & vbCrLf)
+            Dim request As Byte() = Encoding.ASCII.GetBytes("GET " & path & " HTTP/1.1" & vbCrLf & "Host: 127.0.0.1" & vbCrLf & "Connection: close" & vbCrLf & vbCrLf)
             Dim stream As NetworkStream = client.GetStream()
             Await stream.WriteAsync(request, 0, request.Length)
             Using reader As New IO.StreamReader(stream, Encoding.ASCII)
@@ -32,7 +32,9 @@ Public Class WebViewTests
         Assert.StartsWith("HTTP/1.1 200 OK", timer)
         Assert.EndsWith("<span style=""color:#FFA500;"">12:34</span>", timer)
 
-        Assert.StartsWith("HTTP/1.1 400 Bad Request", Await HttpGet(18181, "/other.html"))
+        Dim refused As String = Await HttpGet(18181, "/other.html")
+        Assert.StartsWith("HTTP/1.1 400 Bad Request", refused)
+        Assert.EndsWith("</html>", refused)
     End Function
 
     <Fact>
