@@ -1,7 +1,6 @@
 Imports System.IO
 Imports System.Net
 Imports System.Net.Sockets
-Imports System.Runtime.CompilerServices
 Imports System.Text
 Imports System.Threading
 Imports System.Windows
@@ -26,7 +25,7 @@ Public Class NetworkWebListener
     ''' There is no blank line at the end because Content-length and the header terminator are
     ''' appended per response.
     ''' </summary>
-    Private ReadOnly header100 As String = "HTTP/1.1 200 OK" & vbCrLf &
+    Private ReadOnly header200 As String = "HTTP/1.1 200 OK" & vbCrLf &
                  "Connection: keep-alive" & vbCrLf &
                  "Content-type: text/html" & vbCrLf
 
@@ -54,7 +53,6 @@ Public Class NetworkWebListener
 
     Private Function ParsePacket(ByVal s As String) As String
 
-        Dim h() As String = s.Split(New String() {Environment.NewLine}, StringSplitOptions.None)
         ' The path is the second space-separated token of the request line: "GET /timer.txt
         ' HTTP/1.1" gives "/timer.txt". A query string makes it match no case. Input with no
         ' space throws here, and the caller's catch ends the connection.
@@ -131,7 +129,7 @@ window.onload = getTimer;
         End Select
 
         ' An unmatched path returns "", which the caller answers with header400.
-        Return (Contents)
+        Return Contents
     End Function
 
     ''' <summary>
@@ -177,10 +175,8 @@ window.onload = getTimer;
     Private Async Sub TcpProcessClient(tcpClient As TcpClient)
 
         Dim stream As NetworkStream = tcpClient.GetStream()
-        Dim buffer(BufferSize - 1) As [Byte]
+        Dim buffer(BufferSize - 1) As Byte
         Dim keepalive As Boolean = True
-
-        tcpClient.Client.RemoteEndPoint.ToString()
 
         ' All clients share this token. Cancelling it closes every open stream, so pending
         ' reads throw and end their loops.
@@ -206,7 +202,7 @@ window.onload = getTimer;
                         ' Under ASCII the byte count equals the character count, so
                         ' Content-length matches the body. Non-ASCII characters are replaced.
                         Dim bytes As Byte() = System.Text.Encoding.ASCII.GetBytes(FileContents)
-                        Dim header As String = header100
+                        Dim header As String = header200
                         If FileContents = "" Then
                             header = header400
                             keepalive = False
@@ -222,9 +218,7 @@ window.onload = getTimer;
                     Else
                         keepalive = False
                     End If
-                Catch ex1 As ObjectDisposedException
-                    keepalive = False
-                Catch ex2 As Exception When Not TypeOf ex2 Is ObjectDisposedException
+                Catch ex As Exception
                     keepalive = False
                 End Try
             End While
