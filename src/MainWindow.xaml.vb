@@ -59,10 +59,7 @@ Partial Public Class MainWindow
     Public isGenuine As Boolean = True
     Public daysLeft As Integer = 0
 
-    ''' <summary>
-    ''' '''<summary>MutexName: Used for detectin multiple instances</summary>
-    ''' </summary>
-    ''' <remarks></remarks>
+    '''<summary>MutexName: Used for detectin multiple instances</summary>
     Const MutexName As String = "MUTEX_SINGLEINSTANCE_LANRIRIA_COUNTDOWNTIMER"
     Private FirstApplicationInstance As Boolean
     Private MutexApplication As System.Threading.Mutex
@@ -259,8 +256,8 @@ Partial Public Class MainWindow
         ' DoneLoading is False while ApplySettings sets Top, Left, Width and Height, so those
         ' assignments do not overwrite the stored values halfway through applying them.
         If DoneLoading Then
-            Config.Settings.MainWindowHeight = CInt((Height))
-            Config.Settings.MainWindowWidth = CInt((Width))
+            Config.Settings.MainWindowHeight = CInt(Height)
+            Config.Settings.MainWindowWidth = CInt(Width)
         End If
     End Sub
 
@@ -272,12 +269,12 @@ Partial Public Class MainWindow
     ''' <remarks></remarks>
     Private Sub MainWindow_LocationChanged(sender As Object, e As System.EventArgs) Handles Me.LocationChanged
         If DoneLoading Then
-            Config.Settings.MainWindowLeft = CInt((Left))
-            Config.Settings.MainWindowTop = CInt((Top))
+            Config.Settings.MainWindowLeft = CInt(Left)
+            Config.Settings.MainWindowTop = CInt(Top)
             'Prevents main window to move offscreen when minimized and closed 
             If Left = -32000 Then
-                Config.Settings.MainWindowLeft = CInt((RestoreBounds.Left))
-                Config.Settings.MainWindowTop = CInt((RestoreBounds.Top))
+                Config.Settings.MainWindowLeft = CInt(RestoreBounds.Left)
+                Config.Settings.MainWindowTop = CInt(RestoreBounds.Top)
             End If
         End If
     End Sub
@@ -410,10 +407,10 @@ Partial Public Class MainWindow
         ' Clock mode clears TimerText; the next display tick refills it. ClockMode is saved so the
         ' next start restores the mode.
         If e.DisplayMode = modScreen.DisplayMode.CLOCK Then
-            config.Settings.ClockMode = True
+            Config.Settings.ClockMode = True
             DisplayWindow.TimerText = ""
         Else
-            config.Settings.ClockMode = False
+            Config.Settings.ClockMode = False
         End If
         'Update remote listeners
         NetworkCommandListener.TCPTickSendAll()
@@ -679,7 +676,6 @@ Partial Public Class MainWindow
     Private Sub MenuReOrderPresets_Click(sender As Object, e As System.Windows.RoutedEventArgs)
         ' An upper bound of 8 gives nine elements, one per preset.
         Dim tspan(8) As TimeSpan
-        Dim s = Config.Settings
         tspan(0) = Config.Settings.Preset1
         tspan(1) = Config.Settings.Preset2
         tspan(2) = Config.Settings.Preset3
@@ -836,8 +832,7 @@ Partial Public Class MainWindow
             End If
 
             'Update status bar with ip adresses
-            Dim theIPEntryList As New List(Of ipEntry)
-            theIPEntryList = GetAllIPv4Networks()
+            Dim theIPEntryList As List(Of ipEntry) = GetAllIPv4Networks()
             If theIPEntryList.Count > 0 Then
                 If NetworkWebListener.TcpServerRunning Then
                     Dim ipList As String = "Web view: "
@@ -915,10 +910,10 @@ Partial Public Class MainWindow
     ''' <param name="e"></param>
     ''' <remarks></remarks>
     Private Sub Countdown_Tick(sender As Object, e As System.EventArgs) Handles CountDown.DisplayTick
-        Dim elapsedTime As TimeSpan = CountDown.TimeRemaining()
-        Dim Fmt As String = CountDown.GetFomattedString(elapsedTime, Config.Settings.ShowHours)
+        Dim remaining As TimeSpan = CountDown.TimeRemaining()
+        Dim Fmt As String = CountDown.GetFomattedString(remaining, Config.Settings.ShowHours)
         ' A minus sign marks an overrun past zero, except when the duration itself is zero.
-        If elapsedTime < TimeSpan.FromSeconds(0) And Not (CountDown.Duration = TimeSpan.FromSeconds(0)) Then
+        If remaining < TimeSpan.FromSeconds(0) And Not (CountDown.Duration = TimeSpan.FromSeconds(0)) Then
             Fmt = "-" + Fmt
         End If
         Dim timeNow As DateTime = DateTime.Now
@@ -937,8 +932,8 @@ Partial Public Class MainWindow
                 NetworkWebListener.Color = DisplayWindow.WhiteBrush.ToString().Substring(3)
             Case DisplayMode.TIMER
                 'Update display
-                DisplayWindow.timerText = Fmt
-                DisplayWindow.timerBrush = CountDown.ColorBrush
+                DisplayWindow.TimerText = Fmt
+                DisplayWindow.TimerBrush = CountDown.ColorBrush
 
                 'Update remote listeners
                 NetworkWebListener.TimeRemaining = Fmt
@@ -954,9 +949,9 @@ Partial Public Class MainWindow
         tbCurrentTime.Text = timeNow.ToString("HH\:mm\:ss")
         ' A five-character reading, such as one without hours, gets two spaces on each side.
         If Fmt.Length = 5 Then
-            tbCountDown.Text = "  " & Fmt & "  "
+            tbCountdown.Text = "  " & Fmt & "  "
         Else
-            tbCountDown.Text = Fmt
+            tbCountdown.Text = Fmt
         End If
         tbCountdown.Foreground = CountDown.ColorBrush
         ' The end time is shown only while playing and is rebuilt on every display tick.
