@@ -186,11 +186,11 @@ Public Class DisplayWindow
             Dim TrueDpiY = DpiTransform.M22
 
             ' Determine screen from display number.
-            Dim i As Screen = modScreen.GetScreenFromDisplayNumber(Me.Config.Settings.LastUsedDisplay)
+            Dim displayScreen As Screen = modScreen.GetScreenFromDisplayNumber(Me.Config.Settings.LastUsedDisplay)
 
             ' If lookup by display number fails, default to secondary screen.
-            If IsNothing(i) Then
-                i = modScreen.GetScreenFromDisplayNumber(-1)
+            If IsNothing(displayScreen) Then
+                displayScreen = modScreen.GetScreenFromDisplayNumber(-1)
             End If
 
             WindowState = WindowState.Normal
@@ -198,8 +198,8 @@ Public Class DisplayWindow
             ' Screen bounds are in device pixels, but Left and Top are in DIPs. At 150% scaling, a
             ' left edge of 1920 becomes 1280. The window is set to Normal first so the move takes
             ' effect before it is maximized on that screen.
-            Me.Left = i.Bounds.Left / TrueDpiX
-            Me.Top = i.Bounds.Top / TrueDpiY
+            Me.Left = displayScreen.Bounds.Left / TrueDpiX
+            Me.Top = displayScreen.Bounds.Top / TrueDpiY
 
             If Me.Config.Settings.DisplayHide Then
                 ShowInTaskbar = False
@@ -217,9 +217,6 @@ Public Class DisplayWindow
             Return topBarCanvas.Visibility = Visibility.Visible
         End Get
         Set(ByVal value As Boolean)
-
-            topBarCanvas.Visibility = -1 * value
-
             If value = True Then
                 topBarCanvas.Visibility = Visibility.Visible
             Else
@@ -235,10 +232,6 @@ Public Class DisplayWindow
             Return Me.textClock.Visibility = Visibility.Visible
         End Get
         Set(ByVal value As Boolean)
-
-
-            Me.textClock.Visibility = -1 * value
-
             If value = True Then
                 Me.textClock.Visibility = Visibility.Visible
             Else
@@ -254,9 +247,6 @@ Public Class DisplayWindow
             Return Me.textTimer.Visibility = Visibility.Visible
         End Get
         Set(ByVal value As Boolean)
-
-            Me.textTimer.Visibility = -1 * value
-
             If value = True Then
                 Me.textTimer.Visibility = Visibility.Visible
             Else
@@ -272,10 +262,6 @@ Public Class DisplayWindow
             Return Me.test.Visibility = Visibility.Visible
         End Get
         Set(ByVal value As Boolean)
-
-
-            Me.test.Visibility = -1 * value
-
             If value = True Then
                 Me.test.Visibility = Visibility.Visible
             Else
