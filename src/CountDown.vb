@@ -88,7 +88,7 @@ Public Class CountDown
 
     Public ReadOnly Property ElapsedTimeString As String
         Get
-            Dim ElapsedTimePaused As New TimeSpan(0, 0, 0)
+            Dim ElapsedTimePaused As TimeSpan
 
             If _IsPaused Then
                 ElapsedTimePaused = _PauseSpan + (Now - _PauseStart)
@@ -254,7 +254,6 @@ Public Class CountDown
     End Function
 
     Public Function TimeRemaining() As TimeSpan
-        Dim StopAtZero As Boolean = True
         If IsRunning Then
             ' Example: started at 10:00:00 with a 5 min duration, 30 s paused so far and a 10 s
             ' jog, the countdown ends at 10:05:40.

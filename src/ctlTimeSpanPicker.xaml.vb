@@ -25,8 +25,8 @@ Public Class TimeSpanPicker
             ' Days are folded into hours so spans past a day still show total hours, e.g. 1 day 6
             ' h displays "30".
             textboxHours.Text = (value.Days * 24 + value.Hours).ToString("D2")
-            textboxMinutes.Text = (value.Minutes).ToString("D2")
-            textboxSeconds.Text = (value.Seconds).ToString("D2")
+            textboxMinutes.Text = value.Minutes.ToString("D2")
+            textboxSeconds.Text = value.Seconds.ToString("D2")
         End Set
     End Property
 

@@ -60,7 +60,7 @@ Public Class dlgVersionCheckWPF
         difference = Now - timeOut
         ' Elapsed 2.7 s floors to 2, showing "OK (3)"; at 5 s elapsed it closes.
         difference_as_int = CInt(Math.Floor(difference.TotalSeconds))
-        timeout_in_secs = 5 - (difference_as_int)
+        timeout_in_secs = 5 - difference_as_int
         If timeout_in_secs > 0 Then
             BtnOk.Content = "OK (" & timeout_in_secs & ")"
         Else
