@@ -756,7 +756,7 @@ Partial Public Class MainWindow
     Public Sub OnlineVersionCheck(sender As Object, e As NetworkCheckVersionEventArgs) Handles NetworkGetVersion.Result
         ' This handler runs off the UI thread, so UI work goes through Dispatcher.Invoke.
         If e.UpdateExists Then
-            System.Windows.Application.Current.Dispatcher.Invoke(New Action(Sub() StatusBarFlash.DefaultText = ("Version " & (e.LatestVersion.ToString & " is available"))))
+            System.Windows.Application.Current.Dispatcher.Invoke(New Action(Sub() StatusBarFlash.DefaultText = "Version " & e.LatestVersion.ToString & " is available"))
         End If
         'Only notify once per version (reset if current version is the latest version!)
         'This part runs in a different thread! Therefore Dispatcher.Invoke()
